@@ -14,12 +14,15 @@ Public Class Form1
 
     ''' <summary>
     ''' The value lands in c:\c2_wt.txt under [G] as "2=value". Any existing key 2 in that section
-    ''' is replaced.
+    ''' is replaced. When the file cannot be written, a message says so and Write is not shown.
     ''' </summary>
     Public Sub WriteIniData(Section As String, Key As String, Value As String)
         Dim sFile As String
         sFile = "c:\c2_wt.txt"
-        WritePrivateProfileString(Section, Key, Value, sFile)
+        If WritePrivateProfileString(Section, Key, Value, sFile) = 0 Then
+            MsgBox("Cannot write " & sFile)
+            Write_Labe.Visible = False
+        End If
     End Sub
 
     Public Enum MyColors
@@ -180,9 +183,18 @@ Public Class Form1
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
         Dim newValue As Integer
 
+        ' The port is closed when it could not be opened or the form has lost focus.
+        If Not COMPort.IsOpen Then
+            Exit Sub
+        End If
+
         ' ReadTo blocks the UI thread until a carriage return arrives or ReadTimeout (3000 ms)
-        ' runs out, which raises TimeoutException.
-        E12value = COMPort.ReadTo(vbCr)
+        ' runs out; a tick that times out reads nothing.
+        Try
+            E12value = COMPort.ReadTo(vbCr)
+        Catch ex As TimeoutException
+            Exit Sub
+        End Try
         E12value = E12value.Trim()
 
         TrmStr = LTrim(E12value)

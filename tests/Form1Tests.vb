@@ -92,7 +92,21 @@ Public Class Form1Tests
     Public Sub NoScaleShowsThePortError()
         Dim expected = Assert.ThrowsAny(Of Exception)(Sub() Call New IO.Ports.SerialPort("COM2").Open()).Message
         Start()
+        Pump(Function() False, 2)
         Assert.Equal({expected}, messages)
+    End Sub
+
+    <Fact>
+    Public Sub ScaleSilentPastTheReadTimeoutIsReadWhenItSends()
+        scale = Process.Start(New ProcessStartInfo("socat", "-u - PTY,link=COM2,rawer") With {.UseShellExecute = False, .RedirectStandardInput = True})
+        Pump(Function() File.Exists("COM2"), 5)
+        Dim form = Start()
+        ' Nothing on the line for longer than the port's 3 s read timeout, then one reading.
+        Pump(Function() False, 4)
+        scale.StandardInput.Write("ST,GS,   12.50 kg" & vbCr)
+        scale.StandardInput.Flush()
+        Pump(Function() form.Controls("Write_Labe").Visible, 6)
+        Assert.Equal({"[G]", "2=12.50"}, File.ReadAllLines(WeightFile))
     End Sub
 
     <Fact>
@@ -119,6 +133,17 @@ Public Class Form1Tests
         Pump(Function() form.IsDisposed, 5)
         Assert.InRange((Date.Now - written).TotalSeconds, 2, 4)
         Assert.Equal("12.50", shownAtClose)
+    End Sub
+
+    <Fact>
+    Public Sub CaptureThatCannotBeWrittenSaysSo()
+        Directory.CreateDirectory(WeightFile)
+        StartScale("12.50")
+        Dim form = Start()
+        Pump(Function() messages.Any(), 6)
+        Pump(Function() False, 0.5)
+        Assert.Equal({"Cannot write c:\c2_wt.txt"}, messages)
+        Assert.False(form.Controls("Write_Labe").Visible)
     End Sub
 
     <Fact>
