@@ -39,9 +39,9 @@ Public Class Form1
     Dim usagecount As Integer
     Dim path As String = "C:\ProgramData\SoftTst.txt"
 
-    Private E12value As String
+    Private scaleLine As String
     Private TrmStr As String
-    Private scubString As String
+    Private weightWithUnit As String
     Private scubString2 As String
     Private scubString3 As String
     Private scubString4 As String
@@ -191,25 +191,25 @@ Public Class Form1
         ' ReadTo blocks the UI thread until a carriage return arrives or ReadTimeout (3000 ms)
         ' runs out; a tick that times out reads nothing.
         Try
-            E12value = COMPort.ReadTo(vbCr)
+            scaleLine = COMPort.ReadTo(vbCr)
         Catch ex As TimeoutException
             Exit Sub
         End Try
-        E12value = E12value.Trim()
+        scaleLine = scaleLine.Trim()
 
-        TrmStr = LTrim(E12value)
-        E12value = RTrim(TrmStr)
-        newValue = Val(E12value.Length.ToString())
+        TrmStr = LTrim(scaleLine)
+        scaleLine = RTrim(TrmStr)
+        newValue = Val(scaleLine.Length.ToString())
 
         ' Only a trimmed line of exactly 17 characters is shown. The weight is taken from
         ' zero-based positions 9 to 13: the first five of the last eight characters.
         If newValue = 17 Then
-            scubString = E12value.Substring(E12value.Length - 8, 8)
-            scubString2 = scubString(0)
-            scubString3 = scubString(1)
-            scubString4 = scubString(2)
-            scubString5 = scubString(3)
-            scubString6 = scubString(4)
+            weightWithUnit = scaleLine.Substring(scaleLine.Length - 8, 8)
+            scubString2 = weightWithUnit(0)
+            scubString3 = weightWithUnit(1)
+            scubString4 = weightWithUnit(2)
+            scubString5 = weightWithUnit(3)
+            scubString6 = weightWithUnit(4)
             Weight.Text = scubString2 + scubString3 + scubString4 + scubString5 + scubString6
             ANSBox.Text = Weight.Text
         End If
