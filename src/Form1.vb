@@ -40,13 +40,7 @@ Public Class Form1
     Dim path As String = "C:\ProgramData\SoftTst.txt"
 
     Private scaleLine As String
-    Private TrmStr As String
     Private weightWithUnit As String
-    Private scubString2 As String
-    Private scubString3 As String
-    Private scubString4 As String
-    Private scubString5 As String
-    Private scubString6 As String
     Private compPro As Integer
     Private shutdown As Integer
 
@@ -181,8 +175,6 @@ Public Class Form1
     End Sub
 
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
-        Dim newValue As Integer
-
         ' The port is closed when it could not be opened or the form has lost focus.
         If Not COMPort.IsOpen Then
             Exit Sub
@@ -197,20 +189,11 @@ Public Class Form1
         End Try
         scaleLine = scaleLine.Trim()
 
-        TrmStr = LTrim(scaleLine)
-        scaleLine = RTrim(TrmStr)
-        newValue = Val(scaleLine.Length.ToString())
-
         ' Only a trimmed line of exactly 17 characters is shown. The weight is taken from
         ' zero-based positions 9 to 13: the first five of the last eight characters.
-        If newValue = 17 Then
+        If scaleLine.Length = 17 Then
             weightWithUnit = scaleLine.Substring(scaleLine.Length - 8, 8)
-            scubString2 = weightWithUnit(0)
-            scubString3 = weightWithUnit(1)
-            scubString4 = weightWithUnit(2)
-            scubString5 = weightWithUnit(3)
-            scubString6 = weightWithUnit(4)
-            Weight.Text = scubString2 + scubString3 + scubString4 + scubString5 + scubString6
+            Weight.Text = weightWithUnit.Substring(0, 5)
             ANSBox.Text = Weight.Text
         End If
 
